@@ -26,7 +26,7 @@ Public Class IslamicDate
 
     Public Property Day() As Integer
         Get
-            Return _date.ArrayType((2))
+            Return _date.ArrayType(2)
         End Get
         Set(ByVal value As Integer)
             ' Each setter rebuilds the whole date from the two parts it keeps plus the new value.

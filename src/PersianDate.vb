@@ -29,7 +29,7 @@ Public Class PersianDate
 
     Public Property Day() As Integer
         Get
-            Return _date.ArrayType((2))
+            Return _date.ArrayType(2)
         End Get
         Set(ByVal value As Integer)
             ' Each setter rebuilds the whole date from the two parts it keeps plus the new value.
@@ -94,18 +94,18 @@ Public Class PersianDate
     End Property
     Public ReadOnly Property MonthPersianName() As String
         Get
-            Return _MonthPersianNames((_date.ArrayType(1) - 1))
+            Return _MonthPersianNames(_date.ArrayType(1) - 1)
         End Get
     End Property
     Public ReadOnly Property MonthArabicName() As String
         Get
-            Return _MonthArabicNames((_date.ArrayType(1) - 1))
+            Return _MonthArabicNames(_date.ArrayType(1) - 1)
         End Get
     End Property
     Public ReadOnly Property YearName() As String
         Get
             ' Year Mod 12 picks one of the twelve names. For example, 1402 Mod 12 = 10.
-            Return _YearNames((_date.ArrayType(0) Mod 12))
+            Return _YearNames(_date.ArrayType(0) Mod 12)
         End Get
     End Property
     Public ReadOnly Property IsLeapYear() As Boolean
