@@ -4,7 +4,7 @@ Imports Persia
 ''' Wraps a Persia MoonDate. ArrayType holds year, month and day at indexes 0, 1 and 2.
 ''' </summary>
 Public Class IslamicDate
-    Private _DayName() As String = New String() {"اِسَّبِت", "اِلأَحَّد", "اِلأِثنين", "اِثَّلاثا", "اِلأَربِعا", "اِلخَميس", "اِجُّمعَة"}
+    Private _DayNames() As String = New String() {"اِسَّبِت", "اِلأَحَّد", "اِلأِثنين", "اِثَّلاثا", "اِلأَربِعا", "اِلخَميس", "اِجُّمعَة"}
     Private _MonthNames() As String = New String() {"محرم", "صفر", "ربيع الاول", "ربيع الثاني", "جمادي الاول", "جمادي الثاني", "رجب", "شعبان", "رمضان", "شوال", "ذي القعدة", "ذي الحجة"}
     ''' <summary>
     ''' These are the longer month names with their honorific titles, in the same order as the plain
@@ -65,7 +65,7 @@ Public Class IslamicDate
         Get
             ' The name array starts at اِسَّبِت, so DayOfWeek is used as a zero-based index. A
             ' value outside 0 to 6 throws.
-            Return _DayName(_date.DayOfWeek)
+            Return _DayNames(_date.DayOfWeek)
         End Get
     End Property
     Public ReadOnly Property MonthName() As String
@@ -143,7 +143,7 @@ Public Class IslamicDate
         ' yy, m and d. The mm token uses the plain month names.
         result = format.Replace("yyyy", _date.ArrayType(0)).Replace("yy", year)
         result = result.Replace("mm", _MonthNames(_date.ArrayType(1) - 1)).Replace("m", _date.ArrayType(1))
-        result = result.Replace("dd", Me._DayName(_date.DayOfWeek)).Replace("d", _date.ArrayType(2).ToString)
+        result = result.Replace("dd", _DayNames(_date.DayOfWeek)).Replace("d", _date.ArrayType(2).ToString)
         Return result
     End Function
 

@@ -6,7 +6,7 @@ Imports Persia
 ''' </summary>
 Public Class PersianDate
 
-    Private _DayName() As String = New String() {"شنبه", "یک شنبه", "دو شنبه", "سه شنبه", "چهار شنبه", "پنج شنبه", "جمعه"}
+    Private _DayNames() As String = New String() {"شنبه", "یک شنبه", "دو شنبه", "سه شنبه", "چهار شنبه", "پنج شنبه", "جمعه"}
     Private _MonthPersianNames() As String = New String() _
     {"فروردین", "اردیبهشت", "خرداد", "تیر", "مرداد", "شهریور", "مهر", "آبان", "آذر", "دی", "بهمن", "اسفند"}
     Private _MonthArabicNames() As String = New String() _
@@ -89,7 +89,7 @@ Public Class PersianDate
         Get
             ' The name array starts at شنبه, so DayOfWeek is used as a zero-based index from that
             ' day. A value outside 0 to 6 throws.
-            Return _DayName(_date.DayOfWeek)
+            Return _DayNames(_date.DayOfWeek)
         End Get
     End Property
     Public ReadOnly Property MonthPersianName() As String
@@ -179,7 +179,7 @@ Public Class PersianDate
         ' the format are also replaced.
         result = format.Replace("yyyy", _date.ArrayType(0)).Replace("yy", year)
         result = result.Replace("mm", _MonthPersianNames(_date.ArrayType(1) - 1)).Replace("m", _date.ArrayType(1))
-        result = result.Replace("dd", _DayName(_date.DayOfWeek)).Replace("d", _date.ArrayType(2).ToString)
+        result = result.Replace("dd", _DayNames(_date.DayOfWeek)).Replace("d", _date.ArrayType(2).ToString)
         Return result
     End Function
 
