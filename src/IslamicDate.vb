@@ -82,8 +82,7 @@ Public Class IslamicDate
         Get
             ' The conversion goes through a Gregorian Date, because the library converts each
             ' calendar to and from Gregorian.
-            Dim dt As Date = Calendar.ConvertToGregorian(_date)
-            Return New PersianDate(dt)
+            Return New PersianDate(Calendar.ConvertToGregorian(_date))
         End Get
     End Property
     Public ReadOnly Property ConvertToGregorian() As Date
@@ -151,7 +150,6 @@ Public Class IslamicDate
     ''' Goes through Gregorian and back, so the stored MoonDate always comes from ConvertToIslamic.
     ''' </summary>
     Protected Function GetIslamicDate(ByVal year As Integer, ByVal month As Integer, ByVal day As Integer) As MoonDate
-        Dim dt As Date = Calendar.ConvertToGregorian(year, month, day, DateType.Islamic)
-        Return Calendar.ConvertToIslamic(dt)
+        Return Calendar.ConvertToIslamic(Calendar.ConvertToGregorian(year, month, day, DateType.Islamic))
     End Function
 End Class

@@ -117,8 +117,7 @@ Public Class PersianDate
         Get
             ' The library converts between calendars through Gregorian, so the date goes to a
             ' Gregorian Date first and then to the Islamic calendar.
-            Dim dt As Date = Calendar.ConvertToGregorian(_date)
-            Return New IslamicDate(dt)
+            Return New IslamicDate(Calendar.ConvertToGregorian(_date))
         End Get
     End Property
     Public ReadOnly Property ConvertToGregorian() As Date
@@ -188,8 +187,7 @@ Public Class PersianDate
     ''' ConvertToPersian, as it does in the other constructors.
     ''' </summary>
     Protected Function GetPersianDate(ByVal year As Integer, ByVal month As Integer, ByVal day As Integer) As SunDate
-        Dim dt As Date = Calendar.ConvertToGregorian(year, month, day, DateType.Persian)
-        Return Calendar.ConvertToPersian(dt)
+        Return Calendar.ConvertToPersian(Calendar.ConvertToGregorian(year, month, day, DateType.Persian))
     End Function
 
 End Class
